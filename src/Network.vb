@@ -1,0 +1,42 @@
+Public Class Network
+
+    Private Shared socketexception As Exception
+    Private Shared IsConnectionSuccessful As Boolean = False
+    Private Shared TimeoutObject As New Threading.ManualResetEvent(False)
+
+    Public Shared Function TCPConnectWithTimeout(ByVal hostName As String, ByVal portNumber As Integer, ByVal timeoutMSec As Integer) As System.Net.Sockets.TcpClient
+        TimeoutObject.Reset()
+        socketexception = Nothing
+
+        Dim tcpclient As System.Net.Sockets.TcpClient = New System.Net.Sockets.TcpClient()
+        tcpclient.BeginConnect(hostName, portNumber, New AsyncCallback(AddressOf CallBackMethod), tcpclient)
+
+        If TimeoutObject.WaitOne(timeoutMSec, False) Then
+            If IsConnectionSuccessful Then
+                Return tcpclient
+            Else
+                Throw socketexception
+            End If
+        Else
+            tcpclient.Close()
+            Throw New TimeoutException("Timeout Exception")
+        End If
+    End Function
+
+    Private Shared Sub CallBackMethod(ByVal asyncresult As IAsyncResult)
+        Try
+            IsConnectionSuccessful = False
+            Dim tcpclient As Net.Sockets.TcpClient = CType(asyncresult.AsyncState, System.Net.Sockets.TcpClient)
+            If Not IsNothing(tcpclient.Client) Then
+                tcpclient.EndConnect(asyncresult)
+                IsConnectionSuccessful = True
+            End If
+        Catch ex As Exception
+            IsConnectionSuccessful = False
+            socketexception = ex
+        Finally
+            TimeoutObject.Set()
+        End Try
+    End Sub
+
+End Class
