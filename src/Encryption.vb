@@ -1,5 +1,9 @@
 Public Class Encryption
 
+    Shared Sub New()
+        System.Text.Encoding.RegisterProvider(System.Text.CodePagesEncodingProvider.Instance)
+    End Sub
+
     Public Shared Function EncryptString(ByVal theString As String) As String
         Dim vSecure As String = Base64Encode(theString)
         Dim chrStart As Char = Left(theString, 1)
