@@ -53,6 +53,7 @@ Public Class Machine
                         strValue = "All-in-One"
                     Case 14
                         strValue = "Sub-Notebook"
+                        Return True
                     Case 15
                         strValue = "Space Saving"
                         Return False

@@ -1,21 +1,23 @@
 Public Class Network
 
-    Private Shared socketexception As Exception
-    Private Shared IsConnectionSuccessful As Boolean = False
-    Private Shared TimeoutObject As New Threading.ManualResetEvent(False)
+    Private socketexception As Exception
+    Private IsConnectionSuccessful As Boolean = False
+    Private TimeoutObject As New Threading.ManualResetEvent(False)
 
     Public Shared Function TCPConnectWithTimeout(ByVal hostName As String, ByVal portNumber As Integer, ByVal timeoutMSec As Integer) As System.Net.Sockets.TcpClient
-        TimeoutObject.Reset()
-        socketexception = Nothing
+        Dim state As New Network
+        state.TimeoutObject.Reset()
+        state.socketexception = Nothing
 
         Dim tcpclient As System.Net.Sockets.TcpClient = New System.Net.Sockets.TcpClient()
-        tcpclient.BeginConnect(hostName, portNumber, New AsyncCallback(AddressOf CallBackMethod), tcpclient)
+        tcpclient.BeginConnect(hostName, portNumber, New AsyncCallback(AddressOf state.CallBackMethod), tcpclient)
 
-        If TimeoutObject.WaitOne(timeoutMSec, False) Then
-            If IsConnectionSuccessful Then
+        If state.TimeoutObject.WaitOne(timeoutMSec, False) Then
+            If state.IsConnectionSuccessful Then
                 Return tcpclient
             Else
-                Throw socketexception
+                tcpclient.Close()
+                Throw state.socketexception
             End If
         Else
             tcpclient.Close()
@@ -23,7 +25,7 @@ Public Class Network
         End If
     End Function
 
-    Private Shared Sub CallBackMethod(ByVal asyncresult As IAsyncResult)
+    Private Sub CallBackMethod(ByVal asyncresult As IAsyncResult)
         Try
             IsConnectionSuccessful = False
             Dim tcpclient As Net.Sockets.TcpClient = CType(asyncresult.AsyncState, System.Net.Sockets.TcpClient)

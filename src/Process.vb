@@ -1,7 +1,6 @@
 Public Class Process
 
     Public Shared Function Run(ByVal command As String, ByVal args As String, ByVal hidden As Boolean, ByVal wait As Boolean) As Integer
-        On Error Resume Next
 
         Dim nProc As New System.Diagnostics.Process
 
@@ -16,14 +15,15 @@ Public Class Process
         If wait Then
             nProc.WaitForExit()
             Dim nExitCode As Integer = nProc.ExitCode
+            nProc.Dispose()
             Return nExitCode
         Else
+            nProc.Dispose()
             Return 0
         End If
     End Function
 
     Public Shared Function RunWithOutput(ByVal command As String, ByVal args As String, ByVal hidden As Boolean) As String
-        On Error Resume Next
         Dim nProc As New System.Diagnostics.Process
 
         nProc.StartInfo.FileName = command
@@ -38,6 +38,7 @@ Public Class Process
         nProc.Start()
         Dim sData As String = nProc.StandardOutput.ReadToEnd()
         nProc.WaitForExit()
+        nProc.Dispose()
 
         Return sData
     End Function

@@ -1,4 +1,6 @@
-' Network keeps shared state, so its tests stay in one class and run one after another.
+' Tests run one at a time: beside others, a busy thread pool can delay a connect's callback past its timeout.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 Public Class NetworkTests
 
     <Fact>
@@ -37,11 +39,18 @@ Public Class NetworkTests
                                                        clients.Add(Network.TCPConnectWithTimeout("127.0.0.1", port, 500))
                                                    Next
                                                End Sub)
+            ' A call that waits keeps its own result while another call connects meanwhile.
+            Dim waiting = Task.Run(Function() Network.TCPConnectWithTimeout("127.0.0.1", port, 2000))
+            Threading.Thread.Sleep(500)
+            Dim other As New TcpListener(IPAddress.Loopback, 0)
+            other.Start()
+            clients.Add(Network.TCPConnectWithTimeout("127.0.0.1", CType(other.LocalEndpoint, IPEndPoint).Port, 5000))
+            Assert.True(clients.Last().Connected)
+            Assert.Throws(Of TimeoutException)(Function() waiting.GetAwaiter().GetResult())
+            other.Stop()
         Finally
             clients.ForEach(Sub(c) c.Close())
             listener.Stop()
-            ' The timed-out connect's callback still signals the shared state: let it come before the next test.
-            Threading.Thread.Sleep(1000)
         End Try
     End Sub
 

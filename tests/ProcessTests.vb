@@ -3,6 +3,7 @@ Public Class ProcessTests
     <Fact>
     Public Sub RunReturnsTheExitCodeWhenWaiting()
         Assert.Equal(3, Process.Run("sh", "-c ""exit 3""", True, True))
+        Assert.Throws(Of ComponentModel.Win32Exception)(Function() Process.Run("no-such-command", "", True, True))
     End Sub
 
     <Fact>
