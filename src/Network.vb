@@ -6,8 +6,6 @@ Public Class Network
 
     Public Shared Function TCPConnectWithTimeout(ByVal hostName As String, ByVal portNumber As Integer, ByVal timeoutMSec As Integer) As System.Net.Sockets.TcpClient
         Dim state As New Network
-        state.TimeoutObject.Reset()
-        state.socketexception = Nothing
 
         Dim tcpclient As System.Net.Sockets.TcpClient = New System.Net.Sockets.TcpClient()
         tcpclient.BeginConnect(hostName, portNumber, New AsyncCallback(AddressOf state.CallBackMethod), tcpclient)
